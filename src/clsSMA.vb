@@ -78,6 +78,8 @@ Public Class clsSMA
     Private m_FirstAdd As Boolean
     Public Overrides Sub Add(ByVal Value As Double)
         '=========================Initial Cycle For Base Class Adding
+        ' When full, every older weight drops by one before the oldest slot is overwritten.
+        ReduceWeight()
         If m_FirstAdd Then m_FirstAdd = False
         ' On an empty buffer the first Add fills every slot with Value.
         If MyBase.Length <> MyBase.Size Then m_FirstAdd = True

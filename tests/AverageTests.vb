@@ -39,8 +39,8 @@ Public Class AverageTests
         Assert.Equal(2.0, a.Average, 9)
     End Sub
 
-    <Theory, InlineData(GetType(clsAverageWeighted))>
-    Public Sub Job5_WeightedSeedsThenLowersOlderWeights(kind As Type)
+    <Theory, InlineData(GetType(clsAverageWeighted)), InlineData(GetType(clsSMA))>
+    Public Sub Job5And6_WeightedSeedsThenLowersOlderWeights(kind As Type)
         Dim make = Function() CType(Activator.CreateInstance(kind, 3), clsAverage)
         Dim a = make()
         Assert.Equal({10.0, 25, 50, 70}, Averages(a, 10, 40, 70, 80))
