@@ -58,5 +58,4 @@ Public Class AverageTests
         seeded.Replace(20)
         Assert.Equal({20.0, 30}, {seeded.Average, Averages(seeded, 40).Single()})
     End Sub
-
 End Class
