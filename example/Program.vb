@@ -32,6 +32,6 @@ Public Module Program
             Next
             Console.WriteLine()
         Next
-        If prices.Length > 0 Then Console.WriteLine("StandardDeviation {0}", averages(0).StandardDeviation)
+        Console.WriteLine("StandardDeviation {0}", averages(0).StandardDeviation)
     End Sub
 End Module

@@ -28,7 +28,8 @@ Public Class clsAverage : Inherits clsFIFO(Of Double)
     End Property
     ''' <summary>
     ''' Population deviation, so the squared distances are divided by Length, not Length - 1. For 2,
-    ''' 4, 4, 4, 5, 5, 7, 9 the mean is 5, the variance 32 / 8 = 4 and the result 2.
+    ''' 4, 4, 4, 5, 5, 7, 9 the mean is 5, the variance 32 / 8 = 4 and the result 2. An empty
+    ''' buffer gives 0, as Average does.
     ''' </summary>
     Public Overridable ReadOnly Property StandardDeviation() As Decimal
         Get
@@ -38,6 +39,7 @@ Public Class clsAverage : Inherits clsFIFO(Of Double)
             Dim AverageValue As Decimal = Average
 
             TempTotal = 0
+            If Length = 0 Then Return 0
             For LoopVariable = 0 To Length - 1
                 Value = Me.Item(LoopVariable) - AverageValue
                 TempTotal += Value * Value 'The Square of the formula

@@ -13,6 +13,7 @@ Public Class clsAverageWeighted : Inherits clsAverage
     Private CSm_Divisor As Double
     Private CSm_WeightedAverage As Double
     Private CSm_WeightedBuffer As Double()
+    Private CSm_FirstAdd As Boolean
 
     Public Sub New(ByVal TotalMemberCount As Integer)
         'Creates a Weighted Average the length of TotalMemberCount
@@ -33,6 +34,7 @@ Public Class clsAverageWeighted : Inherits clsAverage
         ' Cloned so that later adds leave the saved weights alone. Restore clones again so the
         ' snapshot can be restored more than once.
         CSm_WeightedBuffer = CType(m_WeightedBuffer.Clone(), Double())
+        CSm_FirstAdd = m_FirstAdd
     End Sub
 
     Public Overrides Sub SnapshotRestore()
@@ -41,6 +43,7 @@ Public Class clsAverageWeighted : Inherits clsAverage
         m_Divisor = CSm_Divisor
         m_WeightedAverage = CSm_WeightedAverage
         m_WeightedBuffer = CType(CSm_WeightedBuffer.Clone(), Double())
+        m_FirstAdd = CSm_FirstAdd
     End Sub
 
 

@@ -25,6 +25,7 @@ Public Class clsSMA
     Private CSm_Divisor As Double
     Private CSm_WeightedAverage As Double
     Private CSm_WeightedBuffer() As Double
+    Private CSm_FirstAdd As Boolean
     ''' <summary>
     ''' The weighted state is saved together with the base state so a restore yields a matching
     ''' average.
@@ -37,6 +38,7 @@ Public Class clsSMA
         CSm_Divisor = m_Divisor
         CSm_WeightedAverage = m_WeightedAverage
         CSm_WeightedBuffer = CType(m_WeightedBuffer.Clone, Double())
+        CSm_FirstAdd = m_FirstAdd
         '------------------------------
     End Sub
 
@@ -48,6 +50,7 @@ Public Class clsSMA
         m_Divisor = CSm_Divisor
         m_WeightedAverage = CSm_WeightedAverage
         m_WeightedBuffer = CType(CSm_WeightedBuffer.Clone, Double())
+        m_FirstAdd = CSm_FirstAdd
         '------------------------------
     End Sub
 

@@ -189,8 +189,8 @@ Public Class clsScaleHelper
         Get
 
             ' Defaults to one unit per pixel. The getter mutates state without raising the event,
-            ' and with WidthPixel 0 the division throws.
-            If m_scalewidth = 0 Then
+            ' and with WidthPixel 0 it gives 0, as Height does.
+            If m_scalewidth = 0 And WidthPixel > 0 Then
                 m_scalewidth = WidthPixel
                 m_scalefactorx = m_scalewidth / WidthPixel
             End If

@@ -205,7 +205,11 @@ Public Class plgPluginTemplate
         If variable Is Nothing Then
             Return True
         End If
-        variable.reset()
+        Try
+            variable.reset()
+        Catch ex As MissingMemberException
+            Return True
+        End Try
         Return False
     End Function
 

@@ -10,6 +10,7 @@ Public Class AverageTests
     Public Sub Job3_MeanDeviationAndText()
         Dim a As New clsAverage(8)
         Assert.Equal(0, a.Average)
+        Assert.Equal(0D, a.StandardDeviation)
         Assert.Null(a.ToStringArray)
         Assert.Equal("", a.ToOutput)
         Averages(a, 2, 4, 4, 4, 5, 5, 7, 9)

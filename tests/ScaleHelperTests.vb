@@ -39,6 +39,7 @@ Public Class ScaleHelperTests
         s.Top = 300
         Assert.Equal({300D, 200D, 2D}, {s.Top, s.Height, s.FactorY})
         Dim unsized As New clsScaleHelper
+        Assert.Equal(0D, unsized.Width)
         unsized.Width = 50
         Assert.Equal(1D, unsized.FactorX)
     End Sub

@@ -68,6 +68,7 @@ Public Class TemplateTests
         Assert.False(resizable.TryReset(fifo))
         Assert.Equal(0, fifo.Length)
         Assert.True(resizable.TryReset(Nothing))
+        Assert.True(resizable.TryReset(5))
 
         plugin.Dispose()
         resizable.Dispose()
