@@ -10,11 +10,11 @@ Public Class PixelPen
     ''' One white pen of width 1 per instance, returned by reference, so every caller draws with the
     ''' same object.
     ''' </summary>
-    Private _ppp As New Drawing.Pen(Drawing.Color.White)
+    Private _Pen As New Drawing.Pen(Drawing.Color.White)
     <Browsable(False)> _
     Public ReadOnly Property Pen() As Drawing.Pen
         Get
-            Return _ppp
+            Return _Pen
         End Get
     End Property
     Sub New()
@@ -25,30 +25,30 @@ Public Class PixelPen
     End Sub
     Public Property Color() As Drawing.Color
         Get
-            Return _ppp.Color
+            Return _Pen.Color
         End Get
         Set(ByVal Value As Drawing.Color)
-            _ppp.Color = Value
+            _Pen.Color = Value
         End Set
     End Property
 
-    Public Overloads Property Width() As Integer
+    Public Property Width() As Integer
         Get
             ' CInt rounds a fractional width set directly on the Pen.
-            Return CInt(_ppp.Width)
+            Return CInt(_Pen.Width)
         End Get
         Set(ByVal value As Integer)
-            _ppp.Width = value
+            _Pen.Width = value
         End Set
     End Property
 
 
     Public Property DashStyle() As Drawing.Drawing2D.DashStyle
         Get
-            Return _ppp.DashStyle
+            Return _Pen.DashStyle
         End Get
         Set(ByVal Value As Drawing.Drawing2D.DashStyle)
-            _ppp.DashStyle = Value
+            _Pen.DashStyle = Value
         End Set
     End Property
 
