@@ -138,9 +138,9 @@ Public Class clsScaleHelper
 
     End Sub
     Public Sub ZoomY(ByVal ScaleYDelta As Decimal, ByVal Location As Drawing.Point)
-        Dim tmp_oldscale = ToScaleY(CDec(Location.Y))
+        Dim tmp_oldscale = ToScaleY(Location.Y)
         FactorY /= (ScaleYDelta)
-        Dim tmp_newscale = ToScaleY(CDec(Location.Y))
+        Dim tmp_newscale = ToScaleY(Location.Y)
         Bottom += (tmp_oldscale - tmp_newscale)
     End Sub
 #End Region
@@ -235,16 +235,14 @@ Public Class clsScaleHelper
 #Region "X"
     'LEFT POINT+Cliented X
     Public Function ToScaleX(ByVal PixelX As Integer) As Decimal
-        Dim tmp_value As Decimal = Left + (PixelX * FactorX)
         ' Convert.ToInt32 rounds half to even: Left 10, FactorX 0.5, PixelX 5 gives 12.5, which
         ' becomes 12.
-        Return CDec(Convert.ToInt32(tmp_value))
+        Return Convert.ToInt32(Left + (PixelX * FactorX))
     End Function
     'ConverttoPlex X to PIXEL X
     Public Function ToPixelX(ByVal ScaleX As Decimal) As Integer
         ' Example: ScaleX 30, Left 10, FactorX 2 gives pixel 10.
-        Dim tmpvalue As Integer = Convert.ToInt32((ScaleX - Left) / FactorX)
-        Return tmpvalue
+        Return Convert.ToInt32((ScaleX - Left) / FactorX)
     End Function
     Public Function ToPixelWidth(ByVal ScaleSourceX As Decimal) As Integer
         ' A distance only; Left is not subtracted.
@@ -255,14 +253,11 @@ Public Class clsScaleHelper
     'Top point+Cliented Y
     Public Function ToScaleY(ByVal PixelY As Decimal) As Decimal
         ' Pixel 0 maps to Bottom and the scale grows with PixelY; no rounding here.
-        Dim tmp_value As Decimal = Bottom + (PixelY * FactorY)
-        Return tmp_value
+        Return Bottom + (PixelY * FactorY)
     End Function
     'ConverttoPlex Y to PIXEL Y
     Public Function ToPixelY(ByVal ScaleY As Decimal) As Integer
-        Dim tmp_value As Decimal
-        tmp_value = ((ScaleY - Bottom) / FactorY)
-        Return Convert.ToInt32(tmp_value)
+        Return Convert.ToInt32((ScaleY - Bottom) / FactorY)
     End Function
     Public Function ToPixelHeight(ByVal ScaleSourceY As Decimal) As Integer
         ' One pixel is added before rounding: 10 units at FactorY 4 gives 2.5 + 1 = 3.5, which
