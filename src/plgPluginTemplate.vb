@@ -73,8 +73,7 @@ Public Class plgPluginTemplate
     <Browsable(False)> _
     Public Overridable ReadOnly Property HasData() As Boolean Implements IScript.HasData
         Get
-            Dim result As Boolean
-            Return result
+            Return False
         End Get
     End Property
 
@@ -147,7 +146,7 @@ Public Class plgPluginTemplate
         With _host
             For Each h In _HorizontalLinesCollection
                 If _HorizontalLine.Visible = True Then
-                    .DrawLine(_HorizontalLine.Pen, CDec(.StartBar), h, CDec(.EndBar), h)
+                    .DrawLine(_HorizontalLine.Pen, .StartBar, h, .EndBar, h)
                 End If
             Next
         End With
@@ -167,7 +166,7 @@ Public Class plgPluginTemplate
         End Get
         Set(ByVal value As String)
             _HorizontalLinesAt = value
-            Dim x() As String = _HorizontalLinesAt.Split(CChar(","))
+            Dim x() As String = _HorizontalLinesAt.Split(","c)
             Dim y As String
             _HorizontalLinesCollection.Clear()
             For Each y In x
