@@ -118,10 +118,10 @@ Public Class clsAverageWeighted : Inherits clsAverage
         End Get
     End Property
 
-    Private ReadOnly Property WeightedItem(Optional ByVal Index As Integer = ((2 ^ 10) * -1)) As Double
+    Private ReadOnly Property WeightedItem(Optional ByVal Index As Integer = -1024) As Double
         Get
             ' The default marker -1024 selects the newest item.
-            If Index = ((2 ^ 10) * -1) Then Index = Math.Min(Length - 1, Size - 1)
+            If Index = -1024 Then Index = Math.Min(Length - 1, Size - 1)
 
             If (Index < 0) Or (Index >= Size) Then
                 If Length = 0 Then
