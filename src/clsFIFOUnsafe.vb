@@ -40,7 +40,6 @@ Public Class clsFIFOUnsafe(Of t)
     ''' <summary>
     ''' Get \ Set the number of members in the FIFO(0 based)
     ''' </summary>
-    ''' <steps>1. see default constructor</steps>
     ''' <param name="value"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
